@@ -5,11 +5,6 @@ Imports Telerik.Web.UI
 Partial Class admin_powershellscripts_validation_default
     Inherits System.Web.UI.Page
 
-    Public Sub New()
-        AddHandler RadGrid1.ItemDataBound, AddressOf RadGrid1_ItemDataBound
-    End Sub
-
-
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         If Not Page.IsPostBack Then
@@ -62,6 +57,27 @@ Partial Class admin_powershellscripts_validation_default
 
             Dim ScriptToRun As String = "OpenScriptWindow('" & ScriptPath & "','" & ScriptID & "');"
             ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", ScriptToRun.ToString(), True)
+
+        End If
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Gives each item of the row's menu the value that RadMenu1_ItemClick splits:
+    ''' ScriptID¿ScriptName¿Inbuilt.
+    ''' </summary>
+    Protected Sub RadGrid1_ItemDataBound(sender As Object, e As Telerik.Web.UI.GridItemEventArgs) Handles RadGrid1.ItemDataBound
+
+        If TypeOf e.Item Is Telerik.Web.UI.GridDataItem Then
+
+            Dim item As Telerik.Web.UI.GridDataItem = e.Item
+            Dim Value As String = item.GetDataKeyValue("ScriptID") & "¿" & item.GetDataKeyValue("ScriptName") & "¿" & item.GetDataKeyValue("Inbuilt")
+            Dim RadMenu1 As Telerik.Web.UI.RadMenu = item.FindControl("RadMenu1")
+
+            For Each MenuItem As Telerik.Web.UI.RadMenuItem In RadMenu1.Items(0).Items
+                MenuItem.Value = Value
+            Next
 
         End If
 

@@ -7,6 +7,7 @@ Namespace ASP
 
     Public Class admin_powershellscripts_validation_default_aspx
         Inherits Global.admin_powershellscripts_validation_default
+        Implements Global.System.Web.SessionState.IRequiresSessionState
 
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/admin/powershellscripts/validation/default.aspx"
