@@ -72,6 +72,7 @@ Namespace Telerik.Web.UI
             _pageCount = 1
             If AllowPaging Then
                 _pageCount = Math.Max(1, CInt(Math.Ceiling(rows.Count / PageSize)))
+                CurrentPageIndex = Math.Min(CurrentPageIndex, _pageCount - 1)
                 first = CurrentPageIndex * PageSize
                 count = Math.Min(PageSize, rows.Count - first)
             End If
