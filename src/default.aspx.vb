@@ -43,8 +43,8 @@ Partial Class admin_powershellscripts_validation_default
 
         If e.CommandName = "EditScript" Then
 
-            ' CommandArgument holds "path¿id"; for example "A¿7" gives ScriptPath "A" and ScriptID
-            ' "7".
+            ' CommandArgument holds "ScriptID¿Inbuilt"; for example "7¿True" gives ScriptID "7" and
+            ' InBuilt "True".
             Dim SplitArray() As String
             Dim d As String = e.CommandArgument.ToString()
             Dim delimStr As String = "¿"
@@ -52,10 +52,10 @@ Partial Class admin_powershellscripts_validation_default
 
             SplitArray = d.Split(delimiter)
 
-            Dim ScriptPath As String = SplitArray(0)
-            Dim ScriptID As String = SplitArray(1)
+            Dim ScriptID As String = SplitArray(0)
+            Dim InBuilt As String = SplitArray(1)
 
-            Dim ScriptToRun As String = "OpenScriptWindow('" & ScriptPath & "','" & ScriptID & "');"
+            Dim ScriptToRun As String = "OpenScriptWindow('" & ScriptID & "','" & InBuilt & "');"
             ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", ScriptToRun.ToString(), True)
 
         End If
