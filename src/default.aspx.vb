@@ -46,17 +46,13 @@ Partial Class admin_powershellscripts_validation_default
             ' CommandArgument holds "ScriptID¿Inbuilt"; for example "7¿True" gives ScriptID "7" and
             ' InBuilt "True".
             Dim SplitArray() As String
-            Dim d As String = e.CommandArgument.ToString()
-            Dim delimStr As String = "¿"
-            Dim delimiter As Char() = delimStr.ToCharArray
-
-            SplitArray = d.Split(delimiter)
+            SplitArray = e.CommandArgument.ToString().Split("¿"c)
 
             Dim ScriptID As String = SplitArray(0)
             Dim InBuilt As String = SplitArray(1)
 
             Dim ScriptToRun As String = "OpenScriptWindow('" & ScriptID & "','" & InBuilt & "');"
-            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", ScriptToRun.ToString(), True)
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", ScriptToRun, True)
 
         End If
 
@@ -109,7 +105,7 @@ Partial Class admin_powershellscripts_validation_default
         GridActionsComboBox.SelectedValue = "Grid Layout Actions..."
 
         Dim ScriptToRun As String = "displayPopupMessage('Grid Settings Successfully Saved.');"
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", ScriptToRun.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", ScriptToRun, True)
 
     End Sub
 
@@ -121,11 +117,7 @@ Partial Class admin_powershellscripts_validation_default
     Protected Sub RadMenu1_ItemClick(sender As Object, e As Telerik.Web.UI.RadMenuEventArgs)
 
         Dim SplitArray() As String
-        Dim d As String = e.Item.Value.ToString()
-        Dim delimStr As String = "¿"
-        Dim delimiter As Char() = delimStr.ToCharArray
-
-        SplitArray = d.Split(delimiter)
+        SplitArray = e.Item.Value.Split("¿"c)
 
         Dim command As String = e.Item.Text
 
@@ -146,7 +138,7 @@ Partial Class admin_powershellscripts_validation_default
             Dim InBuilt As String = SplitArray(2)
 
             Dim ScriptToRun As String = "TestScriptManually('" & ScriptID & "','" & InBuilt & "');"
-            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", ScriptToRun.ToString(), True)
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", ScriptToRun, True)
 
         ElseIf command = "Delete" Then
 
