@@ -537,12 +537,12 @@ Namespace ASP
 
         Public Sub BindScriptName(sender As Object, e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("ScriptName")), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Me.Eval("ScriptName")))
         End Sub
 
         Public Sub BindScriptCommand(sender As Object, e As EventArgs)
             Dim button As WebControls.LinkButton = CType(sender, WebControls.LinkButton)
-            button.CommandArgument = Convert.ToString(String.Format("{0}¿{1}", Me.Eval("ScriptID"), Me.Eval("Inbuilt")), CultureInfo.CurrentCulture)
+            button.CommandArgument = String.Format("{0}¿{1}", Me.Eval("ScriptID"), Me.Eval("Inbuilt"))
         End Sub
 
         ' ScriptDescription column
@@ -564,7 +564,7 @@ Namespace ASP
 
         Public Sub BindDescription(sender As Object, e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("ScriptDescription")), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Me.Eval("ScriptDescription")))
         End Sub
 
         ' Author column
@@ -588,7 +588,7 @@ Namespace ASP
 
         Public Sub BindAuthor(sender As Object, e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("Author")), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Me.Eval("Author")))
         End Sub
 
         ' UpdatedBy column
@@ -612,7 +612,7 @@ Namespace ASP
 
         Public Sub BindUpdatedBy(sender As Object, e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("UpdatedBy")), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Me.Eval("UpdatedBy")))
         End Sub
 
         ' LastUpdated column
@@ -657,7 +657,7 @@ Namespace ASP
 
         Public Sub BindUsageCount(sender As Object, e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("UsageCount")), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Me.Eval("UsageCount")))
         End Sub
 
         ' Inbuilt column
